@@ -16,7 +16,7 @@ Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 #Region "dll exist"
         Try
-            If Not System.IO.File.Exists(Application.StartupPath & "\" & "DirectShowLib-2005.dll") Then
+            If Not System.IO.File.Exists(Application.StartupPath & IO.Path.DirectorySeparatorChar & "DirectShowLib-2005.dll") Then
                 MessageBox.Show("DirectShowLib.dllが見つかりませんでした" & vbCrLf & "実行ファイルと同じディレクトリに配置する必要があります",
                                                                                                 Me.Text,
                                                                                                 MessageBoxButtons.OK,
@@ -24,7 +24,7 @@ Public Class frmMain
                                                                                                 )
                 Me.Dispose()
                 Application.Exit()
-            ElseIf Not isDLL(Application.StartupPath & "\" & "DirectShowLib-2005.dll") Then
+            ElseIf Not isDLL(Application.StartupPath & IO.Path.DirectorySeparatorChar & "DirectShowLib-2005.dll") Then
                 MessageBox.Show("DirectShowLib.dllが不正です",
                                                                                                 Me.Text,
                                                                                                 MessageBoxButtons.OK,
@@ -85,7 +85,7 @@ Public Class frmMain
         AddHandler Microsoft.Win32.SystemEvents.PowerModeChanged, New Microsoft.Win32.PowerModeChangedEventHandler(AddressOf SystemEvents_PowermodeChanged)
 
         frmSelect.ShowDialog()
-        If ds.camera_num < 0 Then Me.Dispose()
+        If ds.camera_num < 0 Then Me.Dispose() : Exit Sub
 
         ds.SetupGraph()
         ds.SetupVideoWindow(Me.videoPanel.Handle)
@@ -187,11 +187,11 @@ Public Class frmMain
                 Case rbtnPath1.Checked
                     ' The desktop path is read again for every shot; the saved path is not used
                     ' for this choice.
-                    filename = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "\"
+                    filename = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & IO.Path.DirectorySeparatorChar
                 Case rbtnPath2.Checked
-                    filename = Me.txtPath.Text & "\"
+                    filename = Me.txtPath.Text & IO.Path.DirectorySeparatorChar
                 Case Else
-                    filename = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & "\"
+                    filename = System.Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory) & IO.Path.DirectorySeparatorChar
 
             End Select
 
@@ -213,7 +213,7 @@ Public Class frmMain
             ' other index writes no file.
             Select Case cmbExt.SelectedIndex
                 Case 0
-                    bmp.Save(filename & ".bmp")
+                    bmp.Save(filename & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
                 Case 1
                     bmp.Save(filename & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
                 Case 2
