@@ -91,12 +91,10 @@ Public Class FrmMainTests
         End Using
         Assert.Matches("^saved \d\d:\d\d:\d\d$", form.lblLog.Text)
 
-        Dim formats As New Dictionary(Of String, Imaging.ImageFormat) From {{".bmp", Imaging.ImageFormat.Bmp}, {".jpg", Imaging.ImageFormat.Jpeg}, {".gif", Imaging.ImageFormat.Gif}}
-        For Each index As Integer In {0, 1, 3}
-            form.cmbExt.SelectedIndex = index
-            Dim ext As String = formats.Keys(If(index = 0, 0, index - 1))
-            Using shot As Image = Image.FromFile(Shoot(form, Desktop, ext))
-                Assert.Equal(formats(ext).Guid, shot.RawFormat.Guid)
+        For Each saved In {(0, ".bmp", Imaging.ImageFormat.Bmp), (1, ".jpg", Imaging.ImageFormat.Jpeg), (3, ".gif", Imaging.ImageFormat.Gif)}
+            form.cmbExt.SelectedIndex = saved.Item1
+            Using shot As Image = Image.FromFile(Shoot(form, Desktop, saved.Item2))
+                Assert.Equal(saved.Item3.Guid, shot.RawFormat.Guid)
             End Using
         Next
         form.Close()

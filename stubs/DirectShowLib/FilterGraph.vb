@@ -68,7 +68,7 @@ Friend Class Graph
     Private visible As Boolean
     Private ReadOnly window As New PictureBox With {.SizeMode = PictureBoxSizeMode.StretchImage, .Visible = False}
 
-    Private Function Shown() As Integer
+    Private Function UpdateWindow() As Integer
         window.Image = frame
         window.Visible = visible AndAlso Not stopped AndAlso frame IsNot Nothing
         Return 0
@@ -81,22 +81,22 @@ Friend Class Graph
 
     Public Function AddFilter(ByVal filter As IBaseFilter, ByVal name As String) As Integer Implements IGraphBuilder.AddFilter
         If TypeOf filter Is VideoRenderer Then frame = CType(filter, VideoRenderer).Source.Picture
-        Return Shown()
+        Return UpdateWindow()
     End Function
 
     Public Function Run() As Integer Implements IMediaControl.Run
         stopped = False
-        Return Shown()
+        Return UpdateWindow()
     End Function
 
     Public Function Pause() As Integer Implements IMediaControl.Pause
         stopped = False
-        Return Shown()
+        Return UpdateWindow()
     End Function
 
     Public Function [Stop]() As Integer Implements IMediaControl.Stop
         stopped = True
-        Return Shown()
+        Return UpdateWindow()
     End Function
 
     Public Function get_VideoWidth(ByRef width As Integer) As Integer Implements IBasicVideo.get_VideoWidth
@@ -147,7 +147,7 @@ Friend Class Graph
 
     Public Function put_Visible(ByVal visible As OABool) As Integer Implements IVideoWindow.put_Visible
         Me.visible = (visible = OABool.True)
-        Return Shown()
+        Return UpdateWindow()
     End Function
 
     Public Function SetWindowPosition(ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal height As Integer) As Integer Implements IVideoWindow.SetWindowPosition
