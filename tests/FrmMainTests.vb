@@ -82,6 +82,8 @@ Public Class FrmMainTests
     Public Sub CaptureSavesTheChosenCameraUprightInEachFormat()
         Dim form As frmMain = Start(1)
         form.cmbExt.SelectedIndex = 2
+        form.rbtnName1.Checked = True
+        form.rbtnPath1.Checked = True
         Using shot As New Bitmap(Shoot(form, Desktop, ".png")), expected As Bitmap = Picture(1)
             For x As Integer = 0 To 3
                 For y As Integer = 0 To 2
@@ -106,6 +108,7 @@ Public Class FrmMainTests
         Dim form As frmMain = Start(0)
         form.cmbExt.SelectedIndex = 2
         form.rbtnName2.Checked = True
+        form.rbtnPath1.Checked = True
         form.txtName.Text = "a:b?c"
         Shoot(form, Desktop, ".png", "abc")
         form.txtName.Text = "???"
