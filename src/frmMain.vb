@@ -24,6 +24,7 @@ Public Class frmMain
                                                                                                 )
                 Me.Dispose()
                 Application.Exit()
+                Exit Sub
             ElseIf Not isDLL(Application.StartupPath & IO.Path.DirectorySeparatorChar & "DirectShowLib-2005.dll") Then
                 MessageBox.Show("DirectShowLib.dllが不正です",
                                                                                                 Me.Text,
@@ -33,6 +34,7 @@ Public Class frmMain
 
                 Me.Dispose()
                 Application.Exit()
+                Exit Sub
             End If
 #End Region
 
@@ -152,6 +154,7 @@ Public Class frmMain
 
     Private Sub btnCap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCap.Click
         Dim bmp As bitmap = Nothing
+        Dim num As IntPtr = IntPtr.Zero
         Try
             Dim bufferSize As Integer
             ' The graph is paused before the frame is grabbed; the Finally block always sets it
@@ -162,7 +165,7 @@ Public Class frmMain
             ' second call.
             basicVideo.GetCurrentImage(bufferSize, IntPtr.Zero)
 
-            Dim num As IntPtr = Marshal.AllocHGlobal(bufferSize)
+            num = Marshal.AllocHGlobal(bufferSize)
             basicVideo.GetCurrentImage(bufferSize, num)
             Dim vWidth, vHeight As Integer
             basicVideo.get_VideoWidth(vWidth)
@@ -171,7 +174,7 @@ Public Class frmMain
             ' GetCurrentImage returns a packed DIB: a 40-byte BITMAPINFOHEADER followed by the
             ' pixels, so scan0 is num + 40. The stride vWidth * 4 assumes 32 bits per pixel; for
             ' 640x480 a row is 2560 bytes. The Bitmap draws from this buffer, so the buffer must
-            ' outlive the Save below.
+            ' outlive the Save below; Finally frees it after the Bitmap is disposed.
             bmp = New Bitmap(vWidth, vHeight, vWidth * 4, PixelFormat.Format32bppRgb, num + 40)
             Select Case True
                 Case IsNothing(bmp)
@@ -200,8 +203,8 @@ Public Class frmMain
 
                 Case rbtnName1.Checked
                     ' Only the time of day is used, so a second shot within the same second (or at
-                    ' the same time on another day) gets the same name, and the save replaces the
-                    ' older file. A shot at 14:05:09 becomes "140509".
+                    ' the same time on another day) gets the same name; freeName then adds "_1",
+                    ' "_2", ... A shot at 14:05:09 becomes "140509".
                     filename += Format(Now, "HHmmss")
                 Case rbtnName2.Checked
                     filename += replaceSpec(Me.txtName.Text)
@@ -213,13 +216,13 @@ Public Class frmMain
             ' other index writes no file.
             Select Case cmbExt.SelectedIndex
                 Case 0
-                    bmp.Save(filename & ".bmp", System.Drawing.Imaging.ImageFormat.Bmp)
+                    bmp.Save(freeName(filename, ".bmp"), System.Drawing.Imaging.ImageFormat.Bmp)
                 Case 1
-                    bmp.Save(filename & ".jpg", System.Drawing.Imaging.ImageFormat.Jpeg)
+                    bmp.Save(freeName(filename, ".jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
                 Case 2
-                    bmp.Save(filename & ".png", System.Drawing.Imaging.ImageFormat.Png)
+                    bmp.Save(freeName(filename, ".png"), System.Drawing.Imaging.ImageFormat.Png)
                 Case 3
-                    bmp.Save(filename & ".gif", System.Drawing.Imaging.ImageFormat.Gif)
+                    bmp.Save(freeName(filename, ".gif"), System.Drawing.Imaging.ImageFormat.Gif)
             End Select
 
             lblLog.Text = "saved " & Format(Now, "HH:mm:ss")
@@ -232,6 +235,7 @@ Public Class frmMain
             CType(ds.comGraph, IMediaControl).Run()
 
             If Not IsNothing(bmp) Then bmp.Dispose()
+            If num <> IntPtr.Zero Then Marshal.FreeHGlobal(num)
         End Try
 
     End Sub
@@ -287,6 +291,20 @@ Public Class frmMain
             Return Format(Now, "HHmmss")
         End If
 
+    End Function
+
+    ''' <summary>
+    ''' Gives the name with its extension, or, where that file already exists, the name with "_1",
+    ''' "_2", ... before the extension, so a shot never replaces an earlier one.
+    ''' </summary>
+    Private Function freeName(ByVal name As String, ByVal ext As String) As String
+        Dim path As String = name & ext
+        Dim n As Integer = 0
+        Do While System.IO.File.Exists(path)
+            n += 1
+            path = name & "_" & n & ext
+        Loop
+        Return path
     End Function
 
     Private Function isDLL(ByVal path As String) As Boolean

@@ -11,6 +11,8 @@ Public Class FrmMainTests
         For camera As Integer = 0 To 1
             Picture(camera).Save(Path.Combine(cameras, "camera" & camera & ".png"))
         Next
+        Dim big As New Bitmap(2000, 2000)
+        big.Save(Path.Combine(cameras, "camera2.png"))
         Environment.SetEnvironmentVariable("CAMERA_DIR", cameras)
         Directory.CreateDirectory(Desktop)
         AddHandler Application.ThreadException, Sub(sender, e) Messages.Add(e.Exception.ToString())
@@ -69,13 +71,13 @@ Public Class FrmMainTests
         Return form
     End Function
 
-    ''' <summary>Presses 撮 and gives the file it saved, named by the time when the name is not typed.</summary>
-    Private Shared Function Shoot(ByVal form As frmMain, ByVal folder As String, ByVal ext As String, Optional ByVal name As String = Nothing) As String
-        Dim before As String = Format(Now, "HHmmss")
+    ''' <summary>Presses 撮 and gives the one file it saved, whose name must match the pattern (by default, the time).</summary>
+    Private Shared Function Shoot(ByVal form As frmMain, ByVal folder As String, ByVal ext As String, Optional ByVal name As String = "\d{6}(_\d+)?") As String
+        Dim before() As String = Directory.GetFiles(folder)
         form.btnCap.PerformClick()
-        Dim shot As String = If(name, {before, Format(Now, "HHmmss")}.FirstOrDefault(Function(n) File.Exists(Path.Combine(folder, n & ext))))
-        Assert.True(shot IsNot Nothing AndAlso File.Exists(Path.Combine(folder, shot & ext)), "no shot in " & folder)
-        Return Path.Combine(folder, shot & ext)
+        Dim shot As String = Assert.Single(Directory.GetFiles(folder).Except(before))
+        Assert.Matches("^" & name & Text.RegularExpressions.Regex.Escape(ext) & "$", Path.GetFileName(shot))
+        Return shot
     End Function
 
     <Fact>
@@ -102,6 +104,46 @@ Public Class FrmMainTests
         form.Close()
         Assert.Empty(Messages)
     End Sub
+
+    <Fact>
+    Public Sub ShotsReplaceNoEarlierFile()
+        Dim folder As String = NewFolder()
+        Dim form As frmMain = Start(0)
+        form.cmbExt.SelectedIndex = 2
+        form.rbtnName1.Checked = True
+        form.rbtnPath2.Checked = True
+        form.txtPath.Text = folder
+        For second As Integer = 0 To 5
+            File.WriteAllText(Path.Combine(folder, Format(Now.AddSeconds(second), "HHmmss") & ".png"), "earlier")
+        Next
+        form.btnCap.PerformClick()
+        form.Close()
+        Dim files() As String = Directory.GetFiles(folder)
+        Assert.Equal(7, files.Length)
+        Assert.Equal(6, files.Count(Function(f) File.ReadAllText(f) = "earlier"))
+    End Sub
+
+    <Fact>
+    Public Sub ShotsFreeTheirFrame()
+        Dim form As frmMain = Start(2)
+        form.cmbExt.SelectedIndex = 2
+        form.rbtnName1.Checked = True
+        form.rbtnPath1.Checked = True
+        form.btnCap.PerformClick()
+        Dim before As Long = Memory()
+        For shot As Integer = 1 To 5
+            form.btnCap.PerformClick()
+        Next
+        Dim grown As Long = Memory() - before
+        form.Close()
+        Assert.True(grown < 16000000, grown & " bytes more after 5 shots of 16 MB frames")
+    End Sub
+
+    Shared Function Memory() As Long
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Return Process.GetCurrentProcess().WorkingSet64
+    End Function
 
     <Fact>
     Public Sub TypedNameLosesForbiddenCharactersOrFallsBackToTheTime()
