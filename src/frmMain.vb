@@ -10,7 +10,7 @@ Public Class frmMain
     ''' This becomes True only once the preview graph is running. FormClosing saves settings and
     ''' releases the graph only when it is True.
     ''' </summary>
-    Dim idle As Boolean = False
+    Dim previewRunning As Boolean = False
 
 
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -93,13 +93,13 @@ Public Class frmMain
         ds.SetupVideoWindow(Me.videoPanel.Handle)
         CType(ds.comGraph, IMediaControl).Run()
 
-        idle = True
+        previewRunning = True
 
     End Sub
 
     Private Sub frmMain_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
-        If idle Then
+        If previewRunning Then
             Try
                 With My.Settings
                     .extend = cmbExt.SelectedIndex
