@@ -154,7 +154,7 @@ Public Class frmMain
 
     Private Sub btnCap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCap.Click
         Dim bmp As bitmap = Nothing
-        Dim num As IntPtr = IntPtr.Zero
+        Dim buffer As IntPtr = IntPtr.Zero
         Try
             Dim bufferSize As Integer
             ' The graph is paused before the frame is grabbed; the Finally block always sets it
@@ -165,17 +165,17 @@ Public Class frmMain
             ' second call.
             basicVideo.GetCurrentImage(bufferSize, IntPtr.Zero)
 
-            num = Marshal.AllocHGlobal(bufferSize)
-            basicVideo.GetCurrentImage(bufferSize, num)
+            buffer = Marshal.AllocHGlobal(bufferSize)
+            basicVideo.GetCurrentImage(bufferSize, buffer)
             Dim vWidth, vHeight As Integer
             basicVideo.get_VideoWidth(vWidth)
             basicVideo.get_VideoHeight(vHeight)
 
             ' GetCurrentImage returns a packed DIB: a 40-byte BITMAPINFOHEADER followed by the
-            ' pixels, so scan0 is num + 40. The stride vWidth * 4 assumes 32 bits per pixel; for
+            ' pixels, so scan0 is buffer + 40. The stride vWidth * 4 assumes 32 bits per pixel; for
             ' 640x480 a row is 2560 bytes. The Bitmap draws from this buffer, so the buffer must
             ' outlive the Save below; Finally frees it after the Bitmap is disposed.
-            bmp = New Bitmap(vWidth, vHeight, vWidth * 4, PixelFormat.Format32bppRgb, num + 40)
+            bmp = New Bitmap(vWidth, vHeight, vWidth * 4, PixelFormat.Format32bppRgb, buffer + 40)
             Select Case True
                 Case IsNothing(bmp)
                     Throw New Exception("bmp Is Nothing")
@@ -235,7 +235,7 @@ Public Class frmMain
             CType(ds.comGraph, IMediaControl).Run()
 
             If Not IsNothing(bmp) Then bmp.Dispose()
-            If num <> IntPtr.Zero Then Marshal.FreeHGlobal(num)
+            If buffer <> IntPtr.Zero Then Marshal.FreeHGlobal(buffer)
         End Try
 
     End Sub
