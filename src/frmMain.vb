@@ -84,7 +84,7 @@ Public Class frmMain
         ' stays referenced. RemoveHandler with a new delegate works because delegates compare
         ' equal by target and method.
         AddHandler Microsoft.Win32.SystemEvents.SessionEnding, New Microsoft.Win32.SessionEndingEventHandler(AddressOf SystemEvents_SessionEnding)
-        AddHandler Microsoft.Win32.SystemEvents.PowerModeChanged, New Microsoft.Win32.PowerModeChangedEventHandler(AddressOf SystemEvents_PowermodeChanged)
+        AddHandler Microsoft.Win32.SystemEvents.PowerModeChanged, New Microsoft.Win32.PowerModeChangedEventHandler(AddressOf SystemEvents_PowerModeChanged)
 
         frmSelect.ShowDialog()
         If ds.camera_num < 0 Then Me.Dispose() : Exit Sub
@@ -148,12 +148,12 @@ Public Class frmMain
 
     Private Sub frmMain_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         RemoveHandler Microsoft.Win32.SystemEvents.SessionEnding, New Microsoft.Win32.SessionEndingEventHandler(AddressOf SystemEvents_SessionEnding)
-        RemoveHandler Microsoft.Win32.SystemEvents.PowerModeChanged, New Microsoft.Win32.PowerModeChangedEventHandler(AddressOf SystemEvents_PowermodeChanged)
+        RemoveHandler Microsoft.Win32.SystemEvents.PowerModeChanged, New Microsoft.Win32.PowerModeChangedEventHandler(AddressOf SystemEvents_PowerModeChanged)
 
     End Sub
 
     Private Sub btnCap_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCap.Click
-        Dim bmp As bitmap = Nothing
+        Dim bmp As Bitmap = Nothing
         Dim buffer As IntPtr = IntPtr.Zero
         Try
             Dim bufferSize As Integer
@@ -263,7 +263,7 @@ Public Class frmMain
         CType(ds.comGraph, IMediaControl).Stop()
     End Sub
 
-    Private Sub SystemEvents_PowermodeChanged(ByVal sender As Object, ByVal e As Microsoft.Win32.PowerModeChangedEventArgs)
+    Private Sub SystemEvents_PowerModeChanged(ByVal sender As Object, ByVal e As Microsoft.Win32.PowerModeChangedEventArgs)
         ' The graph is paused, left for one second with one pass of the message pump, and then run
         ' again. The UI thread is blocked during that second.
         CType(ds.comGraph, IMediaControl).Pause()
